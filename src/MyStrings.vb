@@ -52,8 +52,6 @@ Friend Class MyStrings
 
         ElseIf (type = cdrShapeType.cdrBitmapShape) Then
             Return Invalid
-        ElseIf (type = cdrShapeType.cdrBitmapShape) Then
-            Return Invalid
         ElseIf (type = cdrShapeType.cdrSelectionShape) Then
             Return Invalid
         ElseIf (type = cdrShapeType.cdrGuidelineShape) Then
